@@ -25,12 +25,11 @@ Public Class LauncherTests
         End Function
     End Class
 
-    Private Function Open(ByVal SavedPath As String) As frmMain
+    Private Sub Open(ByVal SavedPath As String)
         SaveSetting("AOEL", "Config", "AgeExe", SavedPath)
         If Form Is Nothing Then Form = New frmMain
         Form.Show()
-        Return Form
-    End Function
+    End Sub
 
     Private Shared Sub WaitFor(ByVal Condition As Func(Of Boolean))
         Dim Deadline As Date = Date.Now.AddSeconds(10)
@@ -53,7 +52,7 @@ Public Class LauncherTests
     End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        Form.Dispose()
+        Form?.Dispose()
         For Each Shell As Process In Process.GetProcessesByName("Explorer")
             Shell.Kill()
         Next
@@ -61,7 +60,6 @@ Public Class LauncherTests
 
     <Fact>
     Public Sub Job1_StartOpensTheWindowWithItsIconImagesAndStatus()
-        SaveSetting("AOEL", "Config", "AgeExe", Game)
         Form = New Start().CreateMainForm()
         Open(Game)
         Assert.Equal("Age Launcher", Form.Text)
