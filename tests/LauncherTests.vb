@@ -79,11 +79,11 @@ Public Class LauncherTests
     Public Sub Job3_ScanSavesTheLastGameOutsideWindows()
         Dim Root As String = InNewDrive("Games", "Games/AoE", "Games/AoE/Windows")
         Dim Expected As String = Root & "/C:/Games/AoE/age2_x1.exe"
+        Dim Saved As Func(Of String) = Function() IO.Path.GetFullPath(GetSetting("AOEL", "Config", "AgeExe"))
         Open("")
-        WaitFor(Function() Form.lblStatus.Text = "Age of Empires II Found, Ready to Play." AndAlso
-                    IO.Path.GetFullPath(GetSetting("AOEL", "Config", "AgeExe")) = Expected)
+        WaitFor(Function() Form.lblStatus.Text = "Age of Empires II Found, Ready to Play." AndAlso Saved() = Expected)
         Threading.Thread.Sleep(500)
-        Assert.Equal(Expected, IO.Path.GetFullPath(GetSetting("AOEL", "Config", "AgeExe")))
+        Assert.Equal(Expected, Saved())
     End Sub
 
     <Fact>
