@@ -171,11 +171,9 @@ Public Class frmMain
     Public Sub TaskKill(ByVal TaskName As String)
         Dim prs As Process
         For Each prs In Process.GetProcessesByName(TaskName)
-            ' TerminateProcess returns zero on failure, so each shell process is retried until it
-            ' ends with exit code 1, while DoEvents keeps the form responsive.
-            Do Until Not TerminateProcess(prs.Handle, &H1) = 0
-                Application.DoEvents()
-            Loop
+            ' Each shell process is ended with exit code 1. TerminateProcess returns zero when the
+            ' process has already ended or may not be ended, and a retry would fail the same way.
+            TerminateProcess(prs.Handle, &H1)
         Next
     End Sub
 
