@@ -164,7 +164,7 @@ Public Class frmMain
             Case 7
                 Return WINDOWS_7_VISTA
             Case Else
-                Return 0
+                Return WINDOWS_OTHER
         End Select
     End Function
 
