@@ -150,12 +150,12 @@ Public Class frmMain
     End Sub
 
     Public Function WindowsVersion() As Integer
-        Dim Full As String
+        Dim FirstDigit As String
         ' Only the first character of OSVersion is kept, e.g. "6.1.7601.65536" gives "6", and
         ' Select Case converts it to compare with the integers. A version starting "10." gives "1"
         ' and returns WINDOWS_OTHER.
-        Full = Strings.Left(My.Computer.Info.OSVersion, 1)
-        Select Case Full
+        FirstDigit = Strings.Left(My.Computer.Info.OSVersion, 1)
+        Select Case FirstDigit
             Case 5
                 'WindowsXp
                 Return WINDOWS_OTHER
