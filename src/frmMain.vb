@@ -65,9 +65,7 @@ Public Class frmMain
 
     Private Sub cmdExecuteAge_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdExecuteAge.Click
         Dim cProcess As Process
-        Dim VersionNumber As Integer
-        VersionNumber = WindowsVersion()
-        If VersionNumber = WINDOWS_7_VISTA Then
+        If WindowsVersion() = WINDOWS_7_VISTA Then
             TaskKill("explorer")
         Else
             'windows XP Config
