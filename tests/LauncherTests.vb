@@ -4,7 +4,7 @@
 ''' running, since its exit ends the launcher's process, so Play runs after the tests that need it
 ''' not running, and tests/run.sh ends it.
 ''' </summary>
-<TestCaseOrderer("Tests.ByName", "Tests")>
+<TestCaseOrderer("Tests.InDeclarationOrder", "Tests")>
 Public Class LauncherTests
     Implements IDisposable
 
@@ -59,7 +59,7 @@ Public Class LauncherTests
     End Sub
 
     <Fact>
-    Public Sub Job1_StartOpensTheWindowWithItsIconImagesAndStatus()
+    Public Sub StartOpensTheWindowWithItsIconImagesAndStatus()
         Form = New Start().CreateMainForm()
         Open(Game)
         Assert.Equal("Age Launcher", Form.Text)
@@ -70,13 +70,13 @@ Public Class LauncherTests
     End Sub
 
     <Fact>
-    Public Sub Job2_SavedPathThatExistsIsTaken()
+    Public Sub SavedPathThatExistsIsTaken()
         Open(Game)
         WaitFor(Function() Form.lblStatus.Text = "Age of Empires found, Ready to Play." AndAlso Form.cmdExecuteAge.Enabled)
     End Sub
 
     <Fact>
-    Public Sub Job3_ScanSavesTheLastGameOutsideWindows()
+    Public Sub ScanSavesTheLastGameOutsideWindows()
         Dim Root As String = InNewDrive("Games", "Games/AoE", "Games/AoE/Windows")
         Dim Expected As String = Root & "/C:/Games/AoE/age2_x1.exe"
         Dim Saved As Func(Of String) = Function() IO.Path.GetFullPath(GetSetting("AOEL", "Config", "AgeExe"))
@@ -87,7 +87,7 @@ Public Class LauncherTests
     End Sub
 
     <Fact>
-    Public Sub Job3_ScanWithNoGameReportsTheError()
+    Public Sub ScanWithNoGameReportsTheError()
         InNewDrive()
         Open(Game & ".gone")
         WaitFor(Function() Form.lblStatus.Text = "Error: age2_x1.exe not found on c:\")
@@ -95,7 +95,7 @@ Public Class LauncherTests
     End Sub
 
     <Fact>
-    Public Sub Job4_PlayEndsTheShellAndStartsTheGameInItsFolder()
+    Public Sub PlayEndsTheShellAndStartsTheGameInItsFolder()
         Dim Shell As Process = Process.Start(IO.Path.Combine(RunFolder, "Explorer.exe"))
         Open(Game)
         WaitFor(Function() Form.cmdExecuteAge.Enabled)
@@ -108,7 +108,7 @@ Public Class LauncherTests
     End Sub
 
     <Fact>
-    Public Sub Job5_ShellButtonEndsAndStartsTheShell()
+    Public Sub ShellButtonEndsAndStartsTheShell()
         Dim Shell As Process = Process.Start(IO.Path.Combine(RunFolder, "Explorer.exe"))
         Open(Game)
         Form.cmdExplorerControl.PerformClick()
@@ -118,11 +118,11 @@ Public Class LauncherTests
     End Sub
 End Class
 
-''' <summary>Runs a class's tests in the order of their names.</summary>
-Public Class ByName
+''' <summary>Runs a class's tests in the order in which they are written.</summary>
+Public Class InDeclarationOrder
     Implements ITestCaseOrderer
 
     Public Function OrderTestCases(Of T As ITestCase)(ByVal TestCases As IEnumerable(Of T)) As IEnumerable(Of T) Implements ITestCaseOrderer.OrderTestCases
-        Return TestCases.OrderBy(Function(TestCase) TestCase.TestMethod.Method.Name)
+        Return TestCases.OrderBy(Function(TestCase) CType(TestCase.TestMethod.Method, IReflectionMethodInfo).MethodInfo.MetadataToken)
     End Function
 End Class
